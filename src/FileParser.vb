@@ -3,7 +3,7 @@ Imports ExcelDataReader
 Module FileParser
 
     'Define the parameters for the API - Talvonor's standards are usally fine here
-    Friend DefaultCollect As Date
+    Friend DefaultCollect As String
     Friend LabelSize As String = "6x4"
     Private RequiredFields As String = "index request_id format_address_default generate_invoice generate_packing_slip reference delivery_instructions smart_shipping_group shipping_charge requested_shipping_service ship_from.name ship_from.phone ship_from.email ship_from.company_name ship_from.address_1 ship_from.address_2 ship_from.address_3 ship_from.city ship_from.postcode ship_from.county ship_from.country_iso ship_from.company_id ship_from.tax_id ship_from.eori_id ship_from.ioss_number ship_to.name ship_to.phone ship_to.email ship_to.company_name ship_to.address_1 ship_to.address_2 ship_to.address_3 ship_to.address_keywords ship_to.city ship_to.county ship_to.postcode ship_to.country_iso parcel.index parcel.dim_width parcel.dim_height parcel.dim_length parcel.dim_unit item.index item.description item.origin_country item.quantity item.value item.value_currency item.weight item.weight_unit item.sku item.hs_code"
     Private HeaderMap As New List(Of String)
@@ -97,6 +97,7 @@ Module FileParser
                     Case "reference" : Order.shipment.reference = Str
                     Case "delivery_instructions" : Order.shipment.delivery_instructions = Str
                     Case "smart_shipping_group" : Order.shipment.smart_shipping_group = Str
+                    Case "shipping_charge" : Order.shipment.shipping_charge = Str
                     Case "requested_shipping_service" : Order.shipment.requested_shipping_service = Str
 
                     Case "ship_from.name" : Order.shipment.ship_from.name = Str
