@@ -254,6 +254,22 @@ Friend Class MainFrm
             If FileInfo.CreationTime.Date < MaxDate Then FileInfo.Delete()
         Next
     End Sub
+    Private Sub ReprintFiles()
+
+        'Reset error//
+        Exception = Nothing
+
+        'Print *.reprint.json records again//
+        ReprintLabels.Reprint()
+
+        'Update status//
+        If Exception Is Nothing Then
+            ShowStatus($"Success: {ReprintCount} labels reprinted", True)
+        Else
+            ShowStatus($"Error: {Exception.Message}", True)
+        End If
+
+    End Sub
     Private Sub SaveSettings()
         'Save to registry//
         Using Key = My.Computer.Registry.CurrentUser.CreateSubKey("SOFTWARE\MelteRio")
@@ -443,6 +459,13 @@ Friend Class MainFrm
             Await Task.Run(Sub() ParseNewFile(FileList.First))
             'New files listed//
             UpdateViewList()
+            'Restart timer//
+            TmrCheck.Start()
+        ElseIf Directory.GetFiles(OrderFolder, "*.reprint.json").Count > 0 Then
+            'Pause timer//
+            TmrCheck.Stop()
+            'Reprint renamed records//
+            Await Task.Run(Sub() ReprintFiles())
             'Restart timer//
             TmrCheck.Start()
         End If
