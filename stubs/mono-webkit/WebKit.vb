@@ -106,6 +106,11 @@ Namespace Mono.WebKit
     Friend Class Engine
         Inherits Node
         Public ReadOnly Property Document As Doc
+        ''' <summary>
+        ''' WebBrowser.Refresh, which runs when a dialog disables the form, reloads through it.
+        ''' Nothing is drawn, so each of its members does nothing.
+        ''' </summary>
+        Public ReadOnly Property Navigation As New Nav
 
         Sub New()
             MyBase.New(GetType(IWebBrowser))
@@ -114,6 +119,13 @@ Namespace Mono.WebKit
         Public Function Load(Handle As IntPtr, Width As Integer, Height As Integer) As Boolean
             Return True
         End Function
+    End Class
+
+    Friend Class Nav
+        Inherits Node
+        Sub New()
+            MyBase.New(GetType(INavigation))
+        End Sub
     End Class
 
     Friend Class Doc
