@@ -96,9 +96,11 @@ Friend Module TestApp
     End Function
 
     ''' <summary>
-    ''' The print jobs that reached the printer stand-in (stubs/printer.sh), one PDF each.
+    ''' The print jobs that reached the printer stand-in (stubs/printer.sh), one PDF each, once CUPS
+    ''' has written every job sent to it, so that no earlier job lands among later ones.
     ''' </summary>
     Function PrinterJobs() As String()
+        WaitFor(Function() Process.Start(New ProcessStartInfo("lpstat", "-o") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd = "")
         Return Directory.GetFiles("/var/spool/cups-pdf/Labels", "*.pdf")
     End Function
 
