@@ -143,10 +143,13 @@ Public Class ImportTests
     Public Sub ViewButtonOpensTheRecordsJson()
         Import(Order(1, "Ann Archer", "1 Long Road"))
         Dim Path = New FileInfo(Directory.GetFiles(OrderFolder, "*.Printed.json").Single).FullName
-        Dim Json = AnswerDialog(Of ViewFrm)(Function(View) View.JSON)
+        Dim Copied = AnswerDialog(Of ViewFrm)(Function(View)
+                                                  View.BtnCopy.PerformClick()
+                                                  Return Clipboard.GetText
+                                              End Function)
         Form.WebView.Document.GetElementById(Path).RaiseEvent("onclick")
-        WaitFor(Function() Json() IsNot Nothing)
-        Assert.Equal(File.ReadAllText(Path), Json())
+        WaitFor(Function() Copied() IsNot Nothing)
+        Assert.Equal(File.ReadAllText(Path), Copied())
     End Sub
 
 End Class

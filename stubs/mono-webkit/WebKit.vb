@@ -1,7 +1,9 @@
 ' A stand-in for the browser engine that Mono lacks here. With MONO_BROWSER_ENGINE=webkit,
 ' Mono.WebBrowser loads this assembly for System.Windows.Forms.WebBrowser. It keeps the page's
 ' body as text, finds elements by id in it and raises the load and click events the control
-' needs. It draws nothing and runs no script.
+' needs. It draws nothing. It runs the page's script blocks with Jint, a JavaScript interpreter,
+' with document standing for this document and window.external for the control's
+' ObjectForScripting; an element's innerText set by a script is written into the body.
 Imports System.Net
 Imports System.Reflection
 Imports System.Runtime.Remoting
@@ -10,6 +12,8 @@ Imports System.Runtime.Remoting.Messaging
 Imports System.Runtime.Remoting.Proxies
 Imports System.Runtime.Remoting.Services
 Imports System.Text.RegularExpressions
+Imports Jint
+Imports Jint.Runtime.Interop
 Imports Mono.WebBrowser
 Imports Mono.WebBrowser.DOM
 
@@ -111,12 +115,17 @@ Namespace Mono.WebKit
         ''' Nothing is drawn, so each of its members does nothing.
         ''' </summary>
         Public ReadOnly Property Navigation As New Nav
+        ''' <summary>
+        ''' The WebBrowser control that owns this engine; its ObjectForScripting is window.external.
+        ''' </summary>
+        Friend Host As System.Windows.Forms.WebBrowser
 
         Sub New()
             MyBase.New(GetType(IWebBrowser))
             Document = New Doc(Me)
         End Sub
         Public Function Load(Handle As IntPtr, Width As Integer, Height As Integer) As Boolean
+            Host = System.Windows.Forms.Control.FromHandle(Handle)
             Return True
         End Function
     End Class
@@ -142,11 +151,22 @@ Namespace Mono.WebKit
             Body = New Elem(Me, "BODY")
         End Sub
         ''' <summary>
-        ''' Takes a whole page; only what is between the body tags is kept.
+        ''' Takes a whole page; only what is between the body tags is kept. Then the page's script
+        ''' blocks run in order in one interpreter.
         ''' </summary>
         Friend Sub Load(Html As String)
             Body.InnerHTML = Regex.Match(Html, "<body[^>]*>(.*)</body>", RegexOptions.Singleline Or RegexOptions.IgnoreCase).Groups(1).Value
             Active = Nothing
+            Dim Script As Jint.Engine = Nothing
+            For Each Block As Match In Regex.Matches(Html, "<script[^>]*>(.*?)</script>", RegexOptions.Singleline Or RegexOptions.IgnoreCase)
+                If Script Is Nothing Then
+                    'Script names are camelCase, the members here are not//
+                    Script = New Jint.Engine(Sub(Options) Options.Interop.TypeResolver = New TypeResolver With {.MemberNameComparer = StringComparer.OrdinalIgnoreCase})
+                    Script.SetValue("document", Me)
+                    Script.SetValue("window", New With {.External = Browser.Host.ObjectForScripting})
+                End If
+                Script.Execute(Block.Groups(1).Value)
+            Next
             Browser.Raise("LoadFinished", New LoadFinishedEventArgs("about:blank"))
         End Sub
         ''' <summary>
@@ -160,7 +180,7 @@ Namespace Mono.WebKit
                 If Attr.Success AndAlso WebUtility.HtmlDecode(Attr.Groups(1).Value & Attr.Groups(2).Value & Attr.Groups(3).Value) = Id Then
                     Dim Start = Tag.Index + Tag.Length
                     Dim Close = Html.IndexOf($"</{Tag.Groups(1).Value}>", Start, StringComparison.OrdinalIgnoreCase)
-                    Return New Elem(Me, Tag.Groups(1).Value.ToUpper, If(Close < 0, "", Html.Substring(Start, Close - Start)), Id)
+                    Return New Elem(Me, Tag.Groups(1).Value.ToUpper, If(Close < 0, "", Html.Substring(Start, Close - Start)), Id, Start)
                 End If
             Next
             Return Nothing
@@ -171,15 +191,20 @@ Namespace Mono.WebKit
         Inherits Node
         Private ReadOnly Page As Doc
         Private ReadOnly Id As String
+        ''' <summary>
+        ''' Where the element's content starts in the body.
+        ''' </summary>
+        Private ReadOnly Start As Integer
         Public ReadOnly Property TagName As String
         Public Property InnerHTML As String
 
-        Sub New(Page As Doc, TagName As String, Optional InnerHTML As String = "", Optional Id As String = Nothing)
+        Sub New(Page As Doc, TagName As String, Optional InnerHTML As String = "", Optional Id As String = Nothing, Optional Start As Integer = 0)
             MyBase.New(GetType(IElement))
             Me.Page = Page
             Me.TagName = TagName
             Me.InnerHTML = InnerHTML
             Me.Id = Id
+            Me.Start = Start
         End Sub
         ''' <summary>
         ''' WebBrowser.DocumentText sets this on the document element to load a page.
@@ -189,10 +214,19 @@ Namespace Mono.WebKit
                 Page.Load(Value)
             End Set
         End Property
-        Public ReadOnly Property InnerText As String
+        ''' <summary>
+        ''' Set, the text replaces the element's content in the body, HTML-encoded, so that the
+        ''' element found again reads it back.
+        ''' </summary>
+        Public Property InnerText As String
             Get
                 Return WebUtility.HtmlDecode(Regex.Replace(InnerHTML, "<[^>]*>", ""))
             End Get
+            Set(Value As String)
+                Dim Html = WebUtility.HtmlEncode(Value)
+                Page.Body.InnerHTML = Page.Body.InnerHTML.Remove(Start, InnerHTML.Length).Insert(Start, Html)
+                InnerHTML = Html
+            End Set
         End Property
         Public Function GetAttribute(Name As String) As String
             Return If(Name.ToLower = "id", Id, Nothing)
