@@ -126,6 +126,8 @@ Public Class ImportTests
         Form.BtnTest.PerformClick()
         WaitFor(Function() Message() IsNot Nothing)
         Assert.StartsWith("Failed: ", Message())
+        ' The dialogs disabled the window, which reloads its page under Mono.
+        Assert.Contains("<table", Form.WebView.Document.Body.InnerHtml)
     End Sub
 
     <Fact>

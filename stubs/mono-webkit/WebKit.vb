@@ -112,9 +112,8 @@ Namespace Mono.WebKit
         Public ReadOnly Property Document As Doc
         ''' <summary>
         ''' WebBrowser.Refresh, which runs when a dialog disables the form, reloads through it.
-        ''' Nothing is drawn, so each of its members does nothing.
         ''' </summary>
-        Public ReadOnly Property Navigation As New Nav
+        Public ReadOnly Property Navigation As Nav
         ''' <summary>
         ''' The WebBrowser control that owns this engine; its ObjectForScripting is window.external.
         ''' </summary>
@@ -123,6 +122,7 @@ Namespace Mono.WebKit
         Sub New()
             MyBase.New(GetType(IWebBrowser))
             Document = New Doc(Me)
+            Navigation = New Nav(Me)
         End Sub
         Public Function Load(Handle As IntPtr, Width As Integer, Height As Integer) As Boolean
             Host = System.Windows.Forms.Control.FromHandle(Handle)
@@ -130,10 +130,22 @@ Namespace Mono.WebKit
         End Function
     End Class
 
+    ''' <summary>
+    ''' Only Reload does anything; the other members answer a default value.
+    ''' </summary>
     Friend Class Nav
         Inherits Node
-        Sub New()
+        Private ReadOnly Browser As Engine
+
+        Sub New(Browser As Engine)
             MyBase.New(GetType(INavigation))
+            Me.Browser = Browser
+        End Sub
+        ''' <summary>
+        ''' WebBrowser.Refresh drops the control's document until the page has loaded again.
+        ''' </summary>
+        Public Sub Reload(Options As ReloadOption)
+            Browser.Document.Load(Browser.Document.Source)
         End Sub
     End Class
 
@@ -143,6 +155,10 @@ Namespace Mono.WebKit
         Public ReadOnly Property DocumentElement As Elem
         Public ReadOnly Property Body As Elem
         Public Property Active As Elem
+        ''' <summary>
+        ''' The page last loaded, whole.
+        ''' </summary>
+        Friend Source As String = ""
 
         Sub New(Browser As Engine)
             MyBase.New(GetType(IDocument))
@@ -155,6 +171,7 @@ Namespace Mono.WebKit
         ''' blocks run in order in one interpreter.
         ''' </summary>
         Friend Sub Load(Html As String)
+            Source = Html
             Body.InnerHTML = Regex.Match(Html, "<body[^>]*>(.*)</body>", RegexOptions.Singleline Or RegexOptions.IgnoreCase).Groups(1).Value
             Active = Nothing
             Dim Script As Jint.Engine = Nothing
