@@ -5,8 +5,8 @@ set -euo pipefail
 cd "$(dirname "$0")"
 root=$(pwd)
 
-# Debian packages: Mono, Xvfb, CUPS with the cups-pdf queue, poppler-utils for the PDF renderer, a font for the label API stand-in.
-packages="mono-complete xvfb xauth cups printer-driver-cups-pdf poppler-utils fonts-dejavu-core"
+# Debian packages: Mono, Xvfb with openbox and trayer, CUPS with the cups-pdf queue, poppler-utils for the PDF renderer, a font for the label API stand-in.
+packages="mono-complete xvfb xauth openbox trayer cups printer-driver-cups-pdf poppler-utils fonts-dejavu-core"
 if ! dpkg -s $packages >/dev/null 2>&1; then
     apt-get update
     DEBIAN_FRONTEND=noninteractive apt-get install -y $packages
@@ -17,8 +17,14 @@ dotnet build tests -v q -nologo
 # The printer stand-in: CUPS with the "Labels" queue.
 bash stubs/printer.sh
 
-# WinForms needs a display.
-if [ -z "${DISPLAY:-}" ]; then
+# WinForms needs a display. The tests get a bare one, as before. The program gets its own, with the desktop's
+# stand-ins on it: openbox, a window manager, and trayer, a system tray that shows the tray icon.
+if [ -z "${DISPLAY:-}" ] && [ "${1:-test}" = start ]; then
+    export DISPLAY=:98
+    pgrep -f "Xvfb :98" >/dev/null || { Xvfb :98 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 2
+        openbox >/dev/null 2>&1 &
+        trayer --edge top --align right --widthtype pixel --width 100 --height 32 >/dev/null 2>&1 & sleep 1; }
+elif [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:99
     pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 2; }
 fi
