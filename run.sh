@@ -19,14 +19,15 @@ bash stubs/printer.sh
 
 # WinForms needs a display. The tests get a bare one, as before. The program gets its own, with the desktop's
 # stand-ins on it: openbox, a window manager, and trayer, a system tray that shows the tray icon.
-if [ -z "${DISPLAY:-}" ] && [ "${1:-test}" = start ]; then
-    export DISPLAY=:98
-    pgrep -f "Xvfb :98" >/dev/null || { Xvfb :98 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 2
-        openbox >/dev/null 2>&1 &
-        trayer --edge top --align right --widthtype pixel --width 100 --height 32 >/dev/null 2>&1 & sleep 1; }
-elif [ -z "${DISPLAY:-}" ]; then
-    export DISPLAY=:99
-    pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 2; }
+if [ -z "${DISPLAY:-}" ]; then
+    if [ "${1:-test}" = start ]; then export DISPLAY=:98; else export DISPLAY=:99; fi
+    if ! pgrep -f "Xvfb $DISPLAY" >/dev/null; then
+        Xvfb $DISPLAY -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 2
+        if [ $DISPLAY = :98 ]; then
+            openbox >/dev/null 2>&1 &
+            trayer --edge top --align right --widthtype pixel --width 100 --height 32 >/dev/null 2>&1 & sleep 1
+        fi
+    fi
 fi
 export MONO_IOMAP=all
 # The browser-engine stand-in: Mono loads the assembly mono-webkit from MONO_PATH.
