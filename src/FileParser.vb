@@ -78,6 +78,12 @@ Module FileParser
         Dim Item As Item = NewItem()
         Dim Str As String
 
+        ' Make sure we have an index > 0 before we consider anything
+        ' Each time we hit an Structures.Request, add the previous Structures.Request to the Structures.Requestlist and start again.
+        ' The index column is read first, so the row's other columns go to the new request wherever it stands.
+        Str = Reader.GetString(HeaderMap.IndexOf("index"))
+        If Str > "" AndAlso Order.index > 0 Then If Str > Order.index Then OrderList.Add(Order) : Order = NewRequest()
+
         For i As Integer = 0 To Reader.FieldCount - 1
             Str = Reader.GetString(i)
             ' Blank cells, and cells that read as Nothing, are skipped. A later row of the same
@@ -85,9 +91,6 @@ Module FileParser
             If Str > "" Then
                 Select Case HeaderMap(i)
                     Case "index"
-                        ' Make sure we have an index > 0 before we consider anything
-                        ' Each time we hit an Structures.Request, add the previous Structures.Request to the Structures.Requestlist and start again.
-                        If Order.index > 0 Then If Str > Order.index Then OrderList.Add(Order) : Order = NewRequest()
                         Order.index = Str
                     Case "format_address_default" : Order.format_address_default = Str
                     Case "request_id" : Order.request_id = Str

@@ -62,6 +62,14 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub IndexColumnAfterTheOthersStillStartsItsOrder()
+        Dim Path = DropCsv("orders.csv", Order(1, "Ann Archer", "1 Long Road"), Order(2, "Ben Baker", "2 Short Street"))
+        File.WriteAllLines(Path, File.ReadAllLines(Path).Select(Function(Line) Line.Substring(Line.IndexOf(",") + 1) & "," & Line.Split(","c)(0)))
+        FileParser.ParseFile(Path)
+        Assert.Equal({"1 Ann Archer", "2 Ben Baker"}, Records().Select(Function(Record) $"{Record.Request.index} {Record.Request.shipment.ship_to.name}").OrderBy(Function(Text) Text))
+    End Sub
+
+    <Fact>
     Public Sub CsvWithoutAHeaderFieldGoesToFailedCsv()
         File.WriteAllText($"{BaseFolder}bad.csv", "index,reference" & vbCrLf & "1,REF1" & vbCrLf)
         Assert.Equal("Error: Header field request_id is required", AwaitTimer(Form))
