@@ -172,7 +172,7 @@ Module FileParser
 
             DefaultCollect = ISODate()
             ' Any exception, including a missing header, jumps to the Catch and the file goes to
-            ' FailFolder.
+            ' FailFolder. If it can't be moved there, it stays for a later tick.
             GetOrderList(Path)
             WriteOrderList()
 
@@ -182,7 +182,11 @@ Module FileParser
             LogEvent("Parse success", $"Parsed {OrderList.Count} records from {IO.Path.GetFileName(Path)}")
 
         Catch ex As Exception
-            IO.File.Move(Path, $"{FailFolder}{Now:dd-MM-yy hh.mm.ss} {Filename}")
+            Try
+                IO.File.Move(Path, $"{FailFolder}{Now:dd-MM-yy hh.mm.ss} {Filename}")
+            Catch MoveEx As Exception
+                HandleException("Move error", MoveEx)
+            End Try
             HandleException("Parse error", ex)
         Finally
             UpdateUIView()

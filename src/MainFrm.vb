@@ -204,7 +204,11 @@ Friend Class MainFrm
         Else
 
             'No connection: copy to fail folder with timestamp//
-            File.Move(Path, $"{FailFolder}{Now: dd-MM-yy hh.mm.ss} {System.IO.Path.GetFileName(Path)}")
+            Try
+                File.Move(Path, $"{FailFolder}{Now: dd-MM-yy hh.mm.ss} {System.IO.Path.GetFileName(Path)}")
+            Catch ex As Exception
+                HandleException("Move error", ex)
+            End Try
 
         End If
 

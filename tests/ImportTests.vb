@@ -97,6 +97,11 @@ Public Class ImportTests
         Assert.StartsWith("Error: ", Import(Order(1, "Ann Archer", "1 Long Road")))
         Assert.Single(Directory.GetFiles(FailFolder, "* orders.csv"))
         Assert.Empty(Records())
+
+        ' A CSV that can't be moved to Failed CSV stays for a later tick, and the timer goes on.
+        Directory.Delete(FailFolder, True)
+        Assert.StartsWith("Error: ", Import(Order(1, "Ann Archer", "1 Long Road")))
+        Assert.True(File.Exists($"{BaseFolder}orders.csv"))
     End Sub
 
     <Fact>
