@@ -41,8 +41,8 @@ Module FileParser
                     MapColumns(Reader, Order)
                 End While
                 ' The last order has no following index to flush it, so it is added here. A file
-                ' with only a header row still gives one request built by NewRequest.
-                OrderList.Add(Order)
+                ' with only a header row gives no request: each data row adds a parcel to its order.
+                If Order.shipment.parcels.Count > 0 Then OrderList.Add(Order)
             End Using
         End Using
 
