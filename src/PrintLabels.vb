@@ -64,6 +64,7 @@ Module PrintLabels
             HandleException("Print label error", ex)
             SetError(Record, ex)
         Finally
+            Label.Value.Dispose()
             WriteRecord(Record)
         End Try
         e.HasMorePages = LabelQueue.Count > 0

@@ -20,6 +20,7 @@ Module ReprintLabels
             ' Throwing here skips Print, but Finally still refreshes the view.
             If reprintJson.Count() = 0 Then Throw New Exception("No labels were found to reprint")
             RecordQueue.Clear()
+            LabelQueue.Clear()
             For Each item In reprintJson
                 RecordQueue.Enqueue(item)
             Next
@@ -64,7 +65,9 @@ Module ReprintLabels
         Try
             ' A record that yields no labels gives a blank page but is still marked Reprinted.
             If LabelQueue.Count Then
-                e.Graphics.DrawImage(LabelQueue.Dequeue, LabelRectangle)
+                Using Label = LabelQueue.Dequeue
+                    e.Graphics.DrawImage(Label, LabelRectangle)
+                End Using
                 ReprintCount += 1
             End If
             Record.Status = "Reprinted"
