@@ -89,7 +89,7 @@ Friend Class MainFrm
     Private Sub CreateFolder(Name As String)
         If Not Directory.Exists(Name) Then Directory.CreateDirectory(Name)
     End Sub
-    Private Sub FrmSettings_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub MainFrm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         'Save registry//
         SaveSettings()
         'Clean up log files//
@@ -108,7 +108,7 @@ Friend Class MainFrm
     ''' Printers must be listed before LoadSettings so the stored printer can be selected. SetIEMode
     ''' runs before the document is loaded.
     ''' </summary>
-    Private Sub FrmSettings_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub MainFrm_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         'Initialise display folder//
         TxtFolder.Text = BaseFolder
@@ -199,7 +199,7 @@ Friend Class MainFrm
             CreateLabels()
 
             'Auto-print labels//
-            PrintLabels.p()
+            PrintLabels.Print()
 
         Else
 

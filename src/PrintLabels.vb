@@ -16,7 +16,7 @@ Module PrintLabels
     ''' downloaded or rendered ends Error and the other records still print. With no labels to
     ''' print no job is sent.
     ''' </summary>
-    Sub p()
+    Sub Print()
         Try
             UpdateUIStatus("Printing labels...")
             PrintCount = 0

@@ -109,7 +109,7 @@ Public Class ImportTests
         Dim Record As New APIRecord With {.Guid = "missing", .Status = "Created"}
         Record.Response.uri = $"http://127.0.0.1:{Port}/labels/missing.pdf"
         WriteRecord(Record)
-        PrintLabels.p()
+        PrintLabels.Print()
         Assert.Equal(0, PrintCount)
         Assert.Equal("Error", Records().Single.Status)
     End Sub
