@@ -14,7 +14,6 @@ Module FileParser
         HeaderMap.Clear()
         'Read the frst line and return it as the header line..
         Reader.Read()
-        Dim Fields As New List(Of String)
 
         For i As Integer = 0 To Reader.FieldCount - 1
             ' Create the list header map
@@ -36,8 +35,7 @@ Module FileParser
                 GetHeaderMap(Reader)
                 Dim Order As Request = NewRequest()
 
-                While _
-                    Reader.Read
+                While Reader.Read
                     MapColumns(Reader, Order)
                 End While
                 ' The last order has no following index to flush it, so it is added here. A file
@@ -194,20 +192,20 @@ Module FileParser
     End Sub
 
     Private Sub WriteOrderList()
-        For Each Item As Request In OrderList
+        For Each Order As Request In OrderList
 
             ' Although the format is consistent we leave the option open to specify To and From formatting.
-            Item.shipment.label_size = LabelSize
-            Item.shipment.label_format = "PDF"
+            Order.shipment.label_size = LabelSize
+            Order.shipment.label_format = "PDF"
 
-            Dim parse = Support.Serialize(Item)
+            Dim Json = Support.Serialize(Order)
             Dim Record As New APIRecord
 
             With Record
                 ' The Guid comes from the serialized request, so it is computed after all fields
                 ' are set.
-                .Guid = MD5(parse, False)
-                .AddRequest(parse)
+                .Guid = MD5(Json, False)
+                .AddRequest(Json)
                 .Status = "Queued"
                 .Message = "Waiting for label to be created..."
                 WriteRecord(Record)

@@ -79,7 +79,7 @@ Module Support
     End Sub
 
     Sub UpdateUIStatus(Status As String, Optional Notify As Boolean = False)
-        DirectCast(Application.OpenForms.Item(0), MainFrm).ShowStatus(Status, Notify)
+        Mainform.ShowStatus(Status, Notify)
     End Sub
 
     Sub UpdateUIView()
