@@ -31,7 +31,7 @@ Namespace Mono.WebKit
     Public Class EngineProxyAttribute
         Inherits ProxyAttribute
         Public Overrides Function CreateInstance(ServerType As Type) As MarshalByRefObject
-            Return New Engine().Face
+            Return New Engine().TransparentProxy
         End Function
     End Class
 
@@ -49,12 +49,12 @@ Namespace Mono.WebKit
         ''' directly, bypassing Invoke, when a finalizer runs at exit.
         ''' </summary>
         Sub New(Target As Node)
-            MyBase.New(Target.Iface)
+            MyBase.New(Target.InterfaceType)
             Me.Target = Target
         End Sub
         Public Property TypeName As String Implements IRemotingTypeInfo.TypeName
         Public Function CanCastTo(FromType As Type, O As Object) As Boolean Implements IRemotingTypeInfo.CanCastTo
-            Return FromType.IsAssignableFrom(Target.Iface)
+            Return FromType.IsAssignableFrom(Target.InterfaceType)
         End Function
         Public Overrides Function Invoke(Msg As IMessage) As IMessage
             If TypeOf Msg Is IConstructionCallMessage Then
@@ -80,30 +80,30 @@ Namespace Mono.WebKit
                     'Pass on the original error//
                     Return New ReturnMessage(Ex.InnerException, Request)
                 End Try
-                If TypeOf Result Is Node Then Result = CType(Result, Node).Face
+                If TypeOf Result Is Node Then Result = CType(Result, Node).TransparentProxy
             End If
             Return New ReturnMessage(Result, Nothing, 0, Request.LogicalCallContext, Request)
         End Function
     End Class
 
     ''' <summary>
-    ''' A plain object behind a proxy that stands for Iface.
+    ''' A plain object behind a proxy that stands for InterfaceType.
     ''' </summary>
     Friend MustInherit Class Node
-        Friend ReadOnly Iface As Type
-        Friend ReadOnly Face As MarshalByRefObject
+        Friend ReadOnly InterfaceType As Type
+        Friend ReadOnly TransparentProxy As MarshalByRefObject
         Friend ReadOnly Handlers As New Dictionary(Of String, [Delegate])
 
-        Sub New(Iface As Type)
-            Me.Iface = Iface
-            Face = New Proxy(Me).GetTransparentProxy
+        Sub New(InterfaceType As Type)
+            Me.InterfaceType = InterfaceType
+            TransparentProxy = New Proxy(Me).GetTransparentProxy
         End Sub
         Friend Function Handler(Name As String) As [Delegate]
             Return If(Handlers.ContainsKey(Name), Handlers(Name), Nothing)
         End Function
         Friend Sub Raise(Name As String, E As EventArgs)
             'Late bound so a handler's error is not wrapped//
-            If Handler(Name) IsNot Nothing Then CObj(Handler(Name)).Invoke(Face, E)
+            If Handler(Name) IsNot Nothing Then CObj(Handler(Name)).Invoke(TransparentProxy, E)
         End Sub
     End Class
 
@@ -254,8 +254,8 @@ Namespace Mono.WebKit
         Public Sub FireEvent(Name As String)
             If Name.ToLower <> "onclick" Then Return
             Page.Active = Me
-            Raise("Click", New NodeEventArgs(Face))
-            Page.Raise("Click", New NodeEventArgs(Face))
+            Raise("Click", New NodeEventArgs(TransparentProxy))
+            Page.Raise("Click", New NodeEventArgs(TransparentProxy))
         End Sub
     End Class
 
